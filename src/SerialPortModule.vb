@@ -1,6 +1,6 @@
 Imports System.IO.Ports
 
-Module SerialPortModule
+Public Module SerialPortModule
     Public WithEvents serialPort As New SerialPort()
 
     Public Function ExtractWeight(ByVal data As String) As String
